@@ -7,6 +7,15 @@ Public Class frmHello
 
     Private buttonColorToggle As Boolean
 
+    ' Inside the form, Left and Right would name its position properties; these reach the string
+    ' functions.
+    Private Shared Shadows Function Left(ByVal str As String, ByVal Length As Integer) As String
+        Return Strings.Left(str, Length)
+    End Function
+    Private Shared Shadows Function Right(ByVal str As String, ByVal Length As Integer) As String
+        Return Strings.Right(str, Length)
+    End Function
+
     Private Sub frmHello_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         WindowState = FormWindowState.Maximized
         Me.Cursor = Cursors.Default
@@ -293,12 +302,13 @@ errhandler:
 
     Private Sub cmdWritePrintFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdWritePrintFile.Click
         Call WritePrinterFile("RoboPro")
-        ' Runs only when enabled in the settings. The bitmap name comes from its text box, and the
-        ' path joins it by the same backslash rule as the print file.
+        ' Runs only when enabled in the settings. The bitmap name comes from its text box. Image.Save
+        ' takes no backslash path where the separator is "/", so the folder and name are joined by
+        ' Path.Combine.
         If APP_OUTPUT_BITMAP_FILE_NAME_WRITE = "TRUE" Then
             APP_OUTPUT_BITMAP_FILE_NAME = txtOutputNameModifiedBitmap.Text
             If Not Right(APP_OUTPUT_BITMAP_FILE_PATH, 1) = "\" Then
-                pbxPictureModBw.Image.Save(APP_OUTPUT_BITMAP_FILE_PATH & "\" & APP_OUTPUT_BITMAP_FILE_NAME)
+                pbxPictureModBw.Image.Save(System.IO.Path.Combine(APP_OUTPUT_BITMAP_FILE_PATH, APP_OUTPUT_BITMAP_FILE_NAME))
             Else
                 pbxPictureModBw.Image.Save(APP_OUTPUT_BITMAP_FILE_PATH & APP_OUTPUT_BITMAP_FILE_NAME)
             End If
