@@ -80,8 +80,8 @@ Public Class PrinterCmd
                     Loop Until APP_RUN_PRINT_PROCESS <> "PAUSE"
                     ' Values from 0 to 32767 move the paper forward by that many pixels and then
                     ' fire the pin. For 0, PrintTime keeps the previous line's value, or 0 at the
-                    ' start.
-                    If Val(ReadData) >= 0 And Val(ReadData) <= 32767 Then
+                    ' start. The end of the file, read as Nothing, is no value and prints nothing.
+                    If Len(ReadData) > 0 And Val(ReadData) >= 0 And Val(ReadData) <= 32767 Then
                         ' MoveY forward
                         If Val(ReadData) > 1 Then
                             'Smooth the paper move
@@ -289,7 +289,7 @@ Public Class PrinterCmd
                         Threading.Thread.Sleep(500)
                         Application.DoEvents()
                     Loop Until APP_RUN_PRINT_PROCESS <> "PAUSE"
-                    If Val(ReadData) >= 0 And Val(ReadData) <= 32767 Then
+                    If Len(ReadData) > 0 And Val(ReadData) >= 0 And Val(ReadData) <= 32767 Then
                         ' MoveY forward
                         If Val(ReadData) > 1 Then
                             'Smooth the paper move

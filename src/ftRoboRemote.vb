@@ -1010,8 +1010,8 @@ transferFileError:
             Code1 = InStr(read, "txt.getVersionNumber()))")
             Code2 = InStr(read, ">>>")
             ' The matched text is 24 characters including the closing brackets; the value starts 2
-            ' after it and ends five before the prompt.
-            Return Mid(read, Code1 + 2 + 24, (Code2 - Code1) - 6 - 24)
+            ' after it and ends three before the prompt.
+            Return Mid(read, Code1 + 2 + 24, (Code2 - Code1) - 4 - 24)
 
         End Function
 

@@ -14,6 +14,7 @@ Public Class SshShell
     ''' </summary>
     Private ReadOnly received As New System.Text.StringBuilder()
     Private redirect As Boolean
+    Private closed As Boolean
 
     Public Sub New(ByVal host As String, ByVal user As String, ByVal password As String)
         client = New SshClient(host, user, password)
@@ -34,22 +35,21 @@ Public Class SshShell
         Dim decoder As System.Text.Decoder = System.Text.Encoding.UTF8.GetDecoder()
         Dim bytes(4095) As Byte
         Dim chars(4095) As Char
-        Do While client.IsConnected
-            Dim count As Integer = shell.Read(bytes, 0, bytes.Length)
-            If count = 0 Then
-                System.Threading.Thread.Sleep(10)
-            Else
-                Dim text As New String(chars, 0, decoder.GetChars(bytes, 0, count, chars, 0))
-                SyncLock received
-                    received.Append(text)
+        Do
+            Dim text As String
+            SyncLock received
+                If closed OrElse Not client.IsConnected Then
                     System.Threading.Monitor.PulseAll(received)
-                End SyncLock
-                If redirect Then Console.Write(text)
-            End If
+                    Exit Do
+                End If
+                Dim count As Integer = shell.Read(bytes, 0, bytes.Length)
+                text = New String(chars, 0, decoder.GetChars(bytes, 0, count, chars, 0))
+                received.Append(text)
+                System.Threading.Monitor.PulseAll(received)
+            End SyncLock
+            If text.Length = 0 Then System.Threading.Thread.Sleep(10)
+            If redirect Then Console.Write(text)
         Loop
-        SyncLock received
-            System.Threading.Monitor.PulseAll(received)
-        End SyncLock
     End Sub
 
     Public Sub WriteLine(ByVal text As String)
@@ -77,6 +77,9 @@ Public Class SshShell
     End Sub
 
     Public Sub Close()
+        SyncLock received
+            closed = True
+        End SyncLock
         shell.Dispose()
         client.Disconnect()
         client.Dispose()

@@ -14,6 +14,8 @@ import io
 import os
 import posixpath
 import shlex
+import socket
+import struct
 import sys
 
 import asyncssh
@@ -140,6 +142,10 @@ class Shell(object):
 
 
 class Server(asyncssh.SSHServer):
+
+    def connection_made(self, conn):
+        # Closes with a reset, so that no closed connection holds port 22 from a new start.
+        conn.get_extra_info('socket').setsockopt(socket.SOL_SOCKET, socket.SO_LINGER, struct.pack('ii', 1, 0))
 
     def begin_auth(self, username):
         return True
