@@ -114,7 +114,6 @@ class ftTXT(object):
 
     def __init__(self, host, port):
         self._host = host
-        self._port = port
 
     def startOnline(self):
         _device.online = True

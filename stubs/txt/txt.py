@@ -41,8 +41,6 @@ def python2_repr(value):
     if isinstance(value, tuple):
         items = [python2_repr(v) for v in value]
         return '(' + ', '.join(items) + (',' if len(items) == 1 else '') + ')'
-    if isinstance(value, list):
-        return '[' + ', '.join(python2_repr(v) for v in value) + ']'
     return repr(value)
 
 
