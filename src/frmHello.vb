@@ -301,6 +301,7 @@ errhandler:
     End Sub
 
     Private Sub cmdWritePrintFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdWritePrintFile.Click
+        APP_ROBO_PRO_PRINTER_FILE_NAME = txtOutputNameRoboProPrinterFile.Text
         Call WritePrinterFile("RoboPro")
         ' Runs only when enabled in the settings. The bitmap name comes from its text box. Image.Save
         ' takes no backslash path where the separator is "/", so the folder and name are joined by

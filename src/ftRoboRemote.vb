@@ -727,12 +727,11 @@ transferFileError:
 
         Public Shared Function incrMotorCmdId(ByVal ComputerNo As Short, ByVal motor As Short) As String
             Dim returnString As String = "incrMotorCmdId error"
-            Dim Index As Object
             Dim read As String
             'Check ComputerNo for limits
             If ComputerNo < 1 Or ComputerNo > MaxConnect Then Return returnString
-            If motor < 1 Then Index = 1
-            If motor > 4 Then Index = 4
+            If motor < 1 Then motor = 1
+            If motor > 4 Then motor = 4
             ' Sent 0-based: motor 1 becomes 0.
             motor = motor - 1
             Dim strTMP As String = "txt.incrMotorCmdId(" & motor & ")"
@@ -744,12 +743,11 @@ transferFileError:
 
         Public Shared Function setMotorDistance(ByVal ComputerNo As Short, ByVal motor As Short, ByVal encoderSteps As Short) As String
             Dim returnString As String = "setMotorDistance error"
-            Dim Index As Object
             Dim read As String
             'Check ComputerNo for limits
             If ComputerNo < 1 Or ComputerNo > MaxConnect Then Return returnString
-            If motor < 1 Then Index = 1
-            If motor > 4 Then Index = 4
+            If motor < 1 Then motor = 1
+            If motor > 4 Then motor = 4
             ' Negative step counts become 0.
             If encoderSteps < 0 Then encoderSteps = 0
             If encoderSteps > 32767 Then encoderSteps = 32767

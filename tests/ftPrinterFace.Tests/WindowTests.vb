@@ -127,8 +127,9 @@ Public Class WindowTests
         Dim folder As String = Directory.CreateDirectory(Path.Combine(Application.StartupPath, "out")).FullName
         ChooseFolder(frm, frm.cmdSearchOutputPathRoboProPrinterFile, folder)
         ChooseFolder(frm, frm.cmdSearchOutputPathModifiedBitmap, folder)
+        frm.txtOutputNameRoboProPrinterFile.Text = "mine.fpr"
         frm.cmdWritePrintFile.PerformClick()
-        Dim printFile As String = Path.Combine(folder, "ftPrinterFace.PrintFile.fpr")
+        Dim printFile As String = Path.Combine(folder, "mine.fpr")
         Assert.Equal({"", "-1000", "-1000", "-1000", "0", "2", "-1000", "1", "-1000", "-1001"}, File.ReadAllLines(printFile))
         Assert.Equal("Print file written", frm.ToolStripStatusLabel2.Text)
         Using bitmap As New Bitmap(Path.Combine(folder, "picture TYPE001.bmp"))
