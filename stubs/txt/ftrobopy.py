@@ -43,8 +43,7 @@ class _Device(object):
         self.target = [None] * 4          # distance of the running command, None outside one
         self.counters = [0.0] * 4
         self.position = [0.0] * 4         # steps, O(2n-1) higher counts up
-        self.sync = [None] * 4
-        self.sound = {'index': 0, 'repeat': 1, 'cmd': 0}
+        self.sound = {'index': 0, 'repeat': 1}
         self.camera = False
         self.last = time.monotonic()
 
@@ -157,7 +156,6 @@ class ftTXT(object):
             _device._stop(motor)
 
     def setMotorSyncMaster(self, slave, master):
-        _device.sync[slave] = master
         log('motor M%d synchronised to %s' % (slave + 1, 'M%d' % master if master else 'none'))
 
     def getCurrentCounterValue(self, idx=None):
@@ -185,7 +183,6 @@ class ftTXT(object):
         _device.sound['repeat'] = repeat
 
     def incrSoundCmdId(self):
-        _device.sound['cmd'] += 1
         log('sound %(index)d played %(repeat)d times' % _device.sound)
 
     def startCameraOnline(self):

@@ -205,15 +205,6 @@ Public Class Window
         WhenThen(Function() dialog() IsNot Nothing, Sub() dialog().AcceptButton.PerformClick())
     End Sub
 
-    Public Shared Sub WaitFor(ByVal condition As Func(Of Boolean), ByVal seconds As Integer)
-        Dim until As Date = Now.AddSeconds(seconds)
-        Do Until condition()
-            Assert.True(Now < until, "timed out")
-            Application.DoEvents()
-            Threading.Thread.Sleep(50)
-        Loop
-    End Sub
-
     ''' <summary>
     ''' Opens a picture through cmdOpenPictureFile and its dialog.
     ''' </summary>
