@@ -212,6 +212,9 @@ errhandler:
         cmdPrinterPause.Enabled = False
         cmdPrinterStop.Enabled = False
         APP_RUN_PRINT_PROCESS = "FALSE"
+        ' The progress timer ends with the print, showing the final progress once unless stopped.
+        If tmrPrintProgress.Enabled Then Call tmrPrintProgress_Tick(sender, e)
+        tmrPrintProgress.Enabled = False
         ToolStripProgressBar1.Visible = False
         Application.DoEvents()
     End Sub

@@ -59,6 +59,8 @@ Public Class ftRoboRemote
 
 
         Count = 1
+        ' A listing that finds no name reports 0, not the count of the previous call.
+        getFileNamesResult(0) = 0
         posStart = 1
         posStop = 1
         Dim breakflag As Boolean
@@ -1154,6 +1156,8 @@ transferFileError:
             ' 50) = 10. That sends 52 steps (0, 10 … 510), each about 100 ms apart, so the ramp
             ' lasts roughly the requested 5 s plus the wait for each prompt.
             DurationX10 = Duration * 10
+            ' A duration of 0 goes from begin to end in one step.
+            If DurationX10 = 0 Then DurationX10 = 1
             Dim SpeedInt As Short
             ' Int rounds down, so a small negative difference already gives -1. Only equal values,
             ' or a positive difference below DurationX10, give 0.

@@ -97,9 +97,10 @@ Public Class PrinterTests
         Assert.True(dots(1)(1) > dots(0)(1) And dots(2)(1) < dots(1)(1), String.Join(" ", dots.Select(Function(d) d(0) & "/" & d(1))))
         Assert.True(dots(2)(0) > dots(1)(0))
         Assert.Equal(100, APP_RUN_PRINT_PROGRESS)
+        Assert.Equal("Printing 100%", frm.ToolStripStatusLabel2.Text)
         Assert.Equal("FALSE", APP_RUN_PRINT_PROCESS)
         Assert.True(frm.cmdOpenPictureFile.Enabled And frm.cmdDisconnect.Enabled)
-        Assert.False(frm.cmdPrinterPause.Enabled Or frm.cmdPrinterStop.Enabled Or frm.ToolStripProgressBar1.Visible)
+        Assert.False(frm.cmdPrinterPause.Enabled Or frm.cmdPrinterStop.Enabled Or frm.ToolStripProgressBar1.Visible Or frm.tmrPrintProgress.Enabled)
     End Sub
 
     <Fact>
