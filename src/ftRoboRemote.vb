@@ -115,6 +115,10 @@ Public Class ftRoboRemote
         Return "getFileNames OK"
 
 getFileNamesError:
+        ' The shell is closed here too; an error while closing it is ignored.
+        On Error GoTo -1
+        On Error Resume Next
+        ssh(Index).Close()
         Return returnString
 
     End Function
@@ -156,6 +160,10 @@ getFileNamesError:
         Return "deleteFile OK"
 
 deleteFileError:
+        ' The shell is closed here too; an error while closing it is ignored.
+        On Error GoTo -1
+        On Error Resume Next
+        ssh(Index).Close()
         Return returnString
 
     End Function
@@ -207,6 +215,10 @@ deleteFileError:
         Return result
 
 discoverFileError:
+        ' The shell is closed here too; an error while closing it is ignored.
+        On Error GoTo -1
+        On Error Resume Next
+        ssh(Index).Close()
         Return result
 
     End Function
@@ -244,10 +256,13 @@ discoverFileError:
         System.Threading.Thread.Sleep(100)
         ' This is the fixed path that getCameraFrame reports, so a frame must be grabbed before
         ' this transfer.
-        sftp(ComputerNo).Get("/opt/knobloch/ftrobopy/PICTURES/txtimg.jpg", targetPath)
-        System.Threading.Thread.Sleep(100)
-
-        sftp(ComputerNo).Close()
+        ' The connection is closed also when the transfer throws.
+        Try
+            sftp(ComputerNo).Get("/opt/knobloch/ftrobopy/PICTURES/txtimg.jpg", targetPath)
+            System.Threading.Thread.Sleep(100)
+        Finally
+            sftp(ComputerNo).Close()
+        End Try
 
         Return "transferPicture OK"
 
@@ -282,7 +297,10 @@ discoverFileError:
         Return "transferFile OK"
 
 transferFileError:
-
+        ' The connection is closed here too; an error while closing it is ignored.
+        On Error GoTo -1
+        On Error Resume Next
+        sftp(ComputerNo).Close()
         Return "transferFile error"
 
     End Function
