@@ -18,11 +18,11 @@ Partial Public Class LanguagePack
 
             ScanString = Right(FileName, Len(FileName) - Len(Application.StartupPath) - 1)
 
-            If Left(ScanString, Len(ScanFileName)) = ScanFileName Then
+            ' At most ten names fit; further language files are left out.
+            If Left(ScanString, Len(ScanFileName)) = ScanFileName And indx <= UBound(LanguageGrpName) Then
                 ' Strips the prefix and the last four characters:
                 ' "ftPrinterFace.Language.English.par" gives "English".
                 ScanString = (Mid(ScanString, Len(ScanFileName) + 1, Len(ScanString) - Len(ScanFileName) - 4))
-                ' At most ten names fit.
                 LanguageGrpName(indx) = ScanString
                 ' Slot 0 holds the name count, as text.
                 LanguageGrpName(0) = indx

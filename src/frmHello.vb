@@ -286,7 +286,10 @@ errhandler:
             Try
                 ' Any load or conversion error is swallowed, and the buttons keep their previous
                 ' state.
-                pbxPictureInput.Image = Image.FromFile(OpenFileDialog1.FileName)
+                ' A copy is shown, so the file is not kept open.
+                Using picture As Image = Image.FromFile(OpenFileDialog1.FileName)
+                    pbxPictureInput.Image = New Bitmap(picture)
+                End Using
                 Application.DoEvents()
                 Call ConvertPictureSize()
                 Call ConvertPictureBw()
@@ -308,13 +311,13 @@ errhandler:
         Call WritePrinterFile("RoboPro")
         ' Runs only when enabled in the settings. The bitmap name comes from its text box. Image.Save
         ' takes no backslash path where the separator is "/", so the folder and name are joined by
-        ' Path.Combine.
+        ' Path.Combine. The format is given, since an image made in memory is otherwise saved as PNG.
         If APP_OUTPUT_BITMAP_FILE_NAME_WRITE = "TRUE" Then
             APP_OUTPUT_BITMAP_FILE_NAME = txtOutputNameModifiedBitmap.Text
             If Not Right(APP_OUTPUT_BITMAP_FILE_PATH, 1) = "\" Then
-                pbxPictureModBw.Image.Save(System.IO.Path.Combine(APP_OUTPUT_BITMAP_FILE_PATH, APP_OUTPUT_BITMAP_FILE_NAME))
+                pbxPictureModBw.Image.Save(System.IO.Path.Combine(APP_OUTPUT_BITMAP_FILE_PATH, APP_OUTPUT_BITMAP_FILE_NAME), Imaging.ImageFormat.Bmp)
             Else
-                pbxPictureModBw.Image.Save(APP_OUTPUT_BITMAP_FILE_PATH & APP_OUTPUT_BITMAP_FILE_NAME)
+                pbxPictureModBw.Image.Save(APP_OUTPUT_BITMAP_FILE_PATH & APP_OUTPUT_BITMAP_FILE_NAME, Imaging.ImageFormat.Bmp)
             End If
         End If
     End Sub
