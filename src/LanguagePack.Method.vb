@@ -59,7 +59,7 @@ Partial Public Class LanguagePack
 
         Finally
             If (Not sr Is Nothing) Then
-                CType(sr, IDisposable).Dispose()
+                sr.Dispose()
             End If
         End Try
 

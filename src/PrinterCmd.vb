@@ -36,7 +36,6 @@ Public Class PrinterCmd
             tmp = TXT.setPwmPulse(1, 5, 512, PrintTime)
         End Sub
         Public Shared Sub PrintBufferData(ByVal BufferPathFilename As String)
-            Dim j As Integer
             Dim i As Integer
             Dim SubLineNumber, Read_Lines As Integer
             Dim PrintTime As Integer
@@ -253,7 +252,6 @@ Public Class PrinterCmd
             tmp = TXT.setPwmPulse(1, 5, 512, PrintTime)
         End Sub
         Public Shared Sub PrintBufferData(ByVal BufferPathFilename As String)
-            Dim j As Integer
             Dim i As Integer
             Dim SubLineNumber, Read_Lines As Integer
             Dim PrintTime As Integer

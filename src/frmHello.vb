@@ -349,7 +349,6 @@ errhandler:
         APP_ACTIVE_LANGUAGE_NAME = cboLanguages.SelectedItem
         LanguagePack.LoadLanguageItems(cboLanguages.SelectedItem)
         Call LanguageRefesh()
-        Dim bChanged As Object = True
     End Sub
 
     Private Sub cboPrinters_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboPrinters.SelectedIndexChanged

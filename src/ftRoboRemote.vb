@@ -178,7 +178,6 @@ deleteFileError:
         'Send command to detect whether file exists
         On Error GoTo discoverFileError
         Dim Index As Object = 11
-        Dim Iterations As Object = 1
         ' Stays False when an error jumps to discoverFileError, so a failed login reads the same
         ' as a missing file.
         Dim result As Boolean
@@ -1147,8 +1146,7 @@ transferFileError:
             ' Pulse has a lower bound of 1 and no upper bound.
             If Pulse <1 then Pulse = 1
             Out = Out - 1
-            Dim strPulse As String = "" & Pulse
-            ssh(ComputerNo).WriteLine("txt.setPwmPulse(" & Out & "," & Value & "," & strPulse & ")")
+            ssh(ComputerNo).WriteLine("txt.setPwmPulse(" & Out & "," & Value & "," & Pulse & ")")
             System.Threading.Thread.Sleep(100)
             Dim read = ssh(ComputerNo).Expect(">>>")
             Return "setPwmPulse OK"
