@@ -18,8 +18,10 @@ Public Class PrinterCmd
         ''' </summary>
         Public Shared Sub InitInOut()
             Dim tmp As String
-            tmp = TXT.M(1, 1, 1, 0, 0)
-            tmp = TXT.I(1, 0, 0, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1)
+            tmp = TXT.M(1, TXT.C_MOTOR, TXT.C_MOTOR, TXT.C_OUTPUT, TXT.C_OUTPUT)
+            tmp = TXT.I(1, TXT.C_VOLTAGE, TXT.C_ANALOG, _
+                TXT.C_SWITCH, TXT.C_DIGITAL, TXT.C_SWITCH, TXT.C_DIGITAL, TXT.C_SWITCH, TXT.C_DIGITAL, _
+                TXT.C_SWITCH, TXT.C_DIGITAL, TXT.C_SWITCH, TXT.C_DIGITAL, TXT.C_SWITCH, TXT.C_DIGITAL, TXT.C_SWITCH, TXT.C_DIGITAL)
             tmp = TXT.setConfig(1)
             tmp = TXT.updateConfig(1)
             tmp = TXT.setPwm(1, 1, 0)
@@ -236,8 +238,10 @@ Public Class PrinterCmd
     Public Class Type002
         Public Shared Sub InitInOut()
             Dim tmp As String
-            tmp = TXT.M(1, 1, 1, 0, 0)
-            tmp = TXT.I(1, 0, 0, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1)
+            tmp = TXT.M(1, TXT.C_MOTOR, TXT.C_MOTOR, TXT.C_OUTPUT, TXT.C_OUTPUT)
+            tmp = TXT.I(1, TXT.C_VOLTAGE, TXT.C_ANALOG, _
+                TXT.C_SWITCH, TXT.C_DIGITAL, TXT.C_SWITCH, TXT.C_DIGITAL, TXT.C_SWITCH, TXT.C_DIGITAL, _
+                TXT.C_SWITCH, TXT.C_DIGITAL, TXT.C_SWITCH, TXT.C_DIGITAL, TXT.C_SWITCH, TXT.C_DIGITAL, TXT.C_SWITCH, TXT.C_DIGITAL)
             tmp = TXT.setConfig(1)
             tmp = TXT.updateConfig(1)
             tmp = TXT.setPwm(1, 1, 0)

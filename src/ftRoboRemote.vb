@@ -48,7 +48,7 @@ Public Class ftRoboRemote
         'List the folder content and close connection afterwards
         On Error GoTo getFileNamesError
         Dim returnString As String = "getFileNames error"
-        Dim Index As Object = 11
+        Dim Index As Object = MaxConnect + 1
         Dim read As Object
         Dim dummy As Object
 
@@ -132,7 +132,7 @@ getFileNamesError:
         'Send command to delete the file
         On Error GoTo deleteFileError
         Dim returnString As String = "deleteFile error"
-        Dim Index As Object = 11
+        Dim Index As Object = MaxConnect + 1
         Dim read As Object
 
         ssh(Index) = New SshShell(ComputerIP, ComputerUser, ComputerUserPW)
@@ -177,7 +177,7 @@ deleteFileError:
         'This method starts the ssh shell and log into TXT remote with user and pw
         'Send command to detect whether file exists
         On Error GoTo discoverFileError
-        Dim Index As Object = 11
+        Dim Index As Object = MaxConnect + 1
         ' Stays False when an error jumps to discoverFileError, so a failed login reads the same
         ' as a missing file.
         Dim result As Boolean
