@@ -782,13 +782,13 @@ errhandler:
 
 
     Private Sub ConvertPictureSize()
-        Dim myInputImageHeigth As Integer = Int(Val(APP_CURRENT_PRINTER_PIXEL_MAX_Y))
+        Dim myOutputImageHeight As Integer = Int(Val(APP_CURRENT_PRINTER_PIXEL_MAX_Y))
         ' The output height is fixed at PIXEL_MAX_Y. The width is maxY × (pixel height / pixel
         ' width) / (source height / source width). Example: maxY 100, pixels 1 high and 2 wide,
         ' and a 300 × 200 source give Int(100 × 0.5 / 0.667) = 75 columns.
-        Dim myInputFactor As Single = APP_CURRENT_PRINTER_PIXEL_HEIGHT / APP_CURRENT_PRINTER_PIXEL_WIDTH
+        Dim myPrinterPixelFactor As Single = APP_CURRENT_PRINTER_PIXEL_HEIGHT / APP_CURRENT_PRINTER_PIXEL_WIDTH
         Dim mySourceImageFactor As Single = pbxPictureInput.Image.Height / pbxPictureInput.Image.Width
-        Dim myOutputImage As Object = New Bitmap(pbxPictureInput.Image, Int(myInputImageHeigth * myInputFactor / mySourceImageFactor), myInputImageHeigth)
+        Dim myOutputImage As Object = New Bitmap(pbxPictureInput.Image, Int(myOutputImageHeight * myPrinterPixelFactor / mySourceImageFactor), myOutputImageHeight)
         pbxPictureModSize.Image = myOutputImage
     End Sub
 
